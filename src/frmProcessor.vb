@@ -85,15 +85,6 @@ Public Class frmProcessor
             Exit Sub
         End If
 
-        aPublisherApp = New Publisher.Application
-
-        aFile = txtFileName.Text
-        ' The file is opened in a new Publisher instance, and that instance is closed by Quit at
-        ' the end.
-        aDocument = aPublisherApp.Open(aFile, False, False, Publisher.PbSaveOptions.pbDoNotSaveChanges)
-
-        aDocument.ActiveWindow.Visible = False
-
         If rb96.Checked = True Then
             aPRes = aPictureResolution.pbPictureResolutionWeb_96dpi
         ElseIf rb150.Checked = True Then
@@ -124,6 +115,15 @@ Public Class frmProcessor
                 End If
             End If
         End If
+
+        aPublisherApp = New Publisher.Application
+
+        aFile = txtFileName.Text
+        ' The file is opened in a new Publisher instance, and that instance is closed by Quit at
+        ' the end.
+        aDocument = aPublisherApp.Open(aFile, False, False, Publisher.PbSaveOptions.pbDoNotSaveChanges)
+
+        aDocument.ActiveWindow.Visible = False
 
         ' Disabled while DoEvents runs so that clicks cannot start a second pass over the same
         ' document.
@@ -157,6 +157,7 @@ Public Class frmProcessor
                     ' files are named 1.png, 2.png and so on. This is why a non-empty target
                     ' folder gets the overwrite prompt.
                     aShapeFile = aFolderName & "\" & CStr(aFileCounter) & ".png"
+                    DownsampleImage(aShape, aShapeFile, aPRes)
                 End If
             Next aShape
 
@@ -165,7 +166,7 @@ Public Class frmProcessor
         Me.lblOverall.Text = "Resampling complete!"
         Me.pbOverall.Value = 100
 
-        System.Windows.Forms.Clipboard.SetDataObject(aDO, True)
+        If Not aDO Is Nothing Then System.Windows.Forms.Clipboard.SetDataObject(aDO, True)
 
         aReturn = sfdSave.ShowDialog
         If aReturn <> DialogResult.Cancel Then

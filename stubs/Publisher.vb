@@ -52,8 +52,8 @@ Namespace Microsoft.Office.Interop.Publisher
                     End If
                     Dim aPage As Page = aDocument.Pages.Item(aDocument.Pages.Count)
                     Dim aFile As String = If(aParts.Length > 5, Path.Combine(aFolder, aParts(5).Trim()), "")
-                    aPage.Shapes.Add(New Shape(aParts(0), Single.Parse(aParts(1), CultureInfo.InvariantCulture), Single.Parse(aParts(2), CultureInfo.InvariantCulture), _
-                        Single.Parse(aParts(3), CultureInfo.InvariantCulture), Single.Parse(aParts(4), CultureInfo.InvariantCulture), aFile, aPage))
+                    Dim aPoints = Function(i As Integer) Single.Parse(aParts(i), CultureInfo.InvariantCulture)
+                    aPage.Shapes.Add(New Shape(aParts(0), aPoints(1), aPoints(2), aPoints(3), aPoints(4), aFile, aPage))
                 Loop
             End Using
             Return aDocument
@@ -65,6 +65,9 @@ Namespace Microsoft.Office.Interop.Publisher
             Return aDocument
         End Function
 
+        ''' <summary>
+        ''' Nothing runs behind the stand-in, so there is nothing to close.
+        ''' </summary>
         Public Sub Quit()
         End Sub
 
@@ -106,7 +109,7 @@ Namespace Microsoft.Office.Interop.Publisher
     ''' A 1-based list whose For Each walks the items that were there when the loop began.
     ''' </summary>
     Public Class Items(Of T)
-        Protected ReadOnly aList As New List(Of T)
+        Private ReadOnly aList As New List(Of T)
 
         Public ReadOnly Property Count As Integer
             Get
@@ -118,7 +121,7 @@ Namespace Microsoft.Office.Interop.Publisher
             Return aList(Index - 1)
         End Function
 
-        Public Sub Add(ByVal pItem As T)
+        Friend Sub Add(ByVal pItem As T)
             aList.Add(pItem)
         End Sub
 
@@ -136,7 +139,7 @@ Namespace Microsoft.Office.Interop.Publisher
         Public ReadOnly Parent As Document
         Public ReadOnly Shapes As Shapes
 
-        Public Sub New(ByVal pParent As Document)
+        Friend Sub New(ByVal pParent As Document)
             Parent = pParent
             Shapes = New Shapes(Me)
         End Sub
@@ -170,7 +173,7 @@ Namespace Microsoft.Office.Interop.Publisher
         Inherits Items(Of Shape)
         Private ReadOnly aPage As Page
 
-        Public Sub New(ByVal pPage As Page)
+        Friend Sub New(ByVal pPage As Page)
             aPage = pPage
         End Sub
 
@@ -198,7 +201,7 @@ Namespace Microsoft.Office.Interop.Publisher
         Public Parent As Page
         Public PictureFormat As PictureFormat
 
-        Public Sub New(ByVal pKind As String, ByVal pLeft As Single, ByVal pTop As Single, ByVal pWidth As Single, ByVal pHeight As Single, ByVal pFile As String, ByVal pParent As Page)
+        Friend Sub New(ByVal pKind As String, ByVal pLeft As Single, ByVal pTop As Single, ByVal pWidth As Single, ByVal pHeight As Single, ByVal pFile As String, ByVal pParent As Page)
             Kind = pKind
             If [Enum].IsDefined(GetType(PbShapeType), pKind) Then Type = [Enum].Parse(GetType(PbShapeType), pKind)
             Left = pLeft

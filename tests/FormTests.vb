@@ -83,4 +83,63 @@ Public Class FormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ProcessResamplesEveryPictureAndSavesThePublication()
+        Dim aFolder As String = NewFolder()
+        Dim aTarget As String = Directory.CreateDirectory(Path.Combine(aFolder, "out")).FullName
+        Using aPicture As New Drawing.Bitmap(10, 10)
+            aPicture.Save(Path.Combine(aFolder, "a.png"))
+        End Using
+        System.IO.File.WriteAllLines(Path.Combine(aFolder, "in.pub"), {"page", "pbPicture 36 72 144 72 a.png", "pbTextFrame 10 10 100 20", "page", "pbLinkedPicture 0 0 72 144 a.png", "pbPicture 100 200 36 36 a.png"})
+        Using aForm = ShownForm()
+            aForm.txtFileName.Text = Path.Combine(aFolder, "in.pub")
+            aForm.txtFolder.Text = aTarget
+            aForm.rb300.Checked = True
+            Answer("Save", Path.Combine(aFolder, "out.pub"))
+            aForm.cmdOK.PerformClick()
+            Assert.Equal("Resampling complete!", aForm.lblOverall.Text)
+        End Using
+        ' A picture W points wide is rendered at 300dpi into W * 300 / 72 pixels.
+        Dim aSizes = {New Drawing.Size(600, 300), New Drawing.Size(300, 600), New Drawing.Size(150, 150)}
+        For i = 1 To 3
+            Using aImage = Drawing.Image.FromFile(Path.Combine(aTarget, i & ".png"))
+                Assert.Equal(aSizes(i - 1), aImage.Size)
+            End Using
+        Next
+        Dim aSaved = New Publisher.Application().Open(Path.Combine(aFolder, "out.pub"), False, False, Publisher.PbSaveOptions.pbDoNotSaveChanges)
+        Dim aShapes = {aSaved.Pages.Item(1).Shapes.Item(3), aSaved.Pages.Item(2).Shapes.Item(3), aSaved.Pages.Item(2).Shapes.Item(4)}
+        Assert.Equal({"1.png 36 72 144 72", "2.png 0 0 72 144", "3.png 100 200 36 36"}, aShapes.Select(Function(s) String.Join(" ", Path.GetFileName(s.File.Replace("\", "/")), s.Left, s.Top, s.Width, s.Height)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ProcessStopsBeforeOpeningAnythingWhenAFieldOrTheFolderIsWrong()
+        Dim aFolder As String = NewFolder()
+        Dim aMissing As String = Path.Combine(aFolder, "missing.pub")   ' Opening it would throw.
+        Using aForm = ShownForm()
+            aForm.txtFileName.Text = aMissing
+            aForm.cmdOK.PerformClick()          ' No folder.
+            aForm.txtFolder.Text = aFolder
+            aForm.cmdOK.PerformClick()          ' No dpi chosen.
+            aForm.rb96.Checked = True
+            aForm.txtFileName.Text = ""
+            aForm.cmdOK.PerformClick()          ' No file.
+            aForm.txtFileName.Text = aMissing
+            aForm.txtFolder.Text = Path.Combine(aFolder, "missing")
+            aForm.cmdOK.PerformClick()          ' A folder that doesn't exist.
+            System.IO.File.WriteAllText(Path.Combine(aFolder, "kept.txt"), "")
+            aForm.txtFolder.Text = aFolder
+            Answer("Cancel")
+            aForm.cmdOK.PerformClick()          ' A folder that holds files, and Cancel to the question.
+            Assert.True(aForm.Enabled)
+        End Using
+        Assert.Equal({Path.Combine(aFolder, "kept.txt")}, Directory.GetFiles(aFolder))
+    End Sub
+
+    <Fact>
+    Public Sub GetVResMapsTheThreeChoicesAndAnyOtherValueToMinusOne()
+        Using aForm As New frmProcessor
+            Assert.Equal({96, 150, 300, -1}, {1, 2, 3, 4}.Select(Function(r) aForm.GetVRes(r)).ToArray())
+        End Using
+    End Sub
+
 End Class
