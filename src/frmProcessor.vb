@@ -186,8 +186,8 @@ Public Class frmProcessor
 
     ''' <summary>
     ''' Renders the shape enlarged in a hidden new document, saves that page as the picture file,
-    ''' then adds the file to the shape's own page at the old position and size. Always returns
-    ''' True.
+    ''' then adds the file to the shape's own page at the old position and size in place of the
+    ''' shape. Always returns True.
     ''' </summary>
     Function DownsampleImage(ByRef aShape As Publisher.Shape, ByVal file As String, ByVal pRes As aPictureResolution) As Boolean
         Dim aPublisherApp As Publisher.Application
@@ -261,7 +261,9 @@ Public Class frmProcessor
             LinkToFile:=Microsoft.Office.Core.MsoTriState.msoFalse, _
             SaveWithDocument:=Microsoft.Office.Core.MsoTriState.msoTrue, _
             Left:=OldLeft, Top:=OldTop, Width:=OldHeight, Height:=OldWidth)
+        aShape.Delete()
 
+        aPublisherApp.Quit()
         aNewDoc = Nothing
         aPublisherApp = Nothing
 

@@ -38,6 +38,14 @@ Namespace Microsoft.Office.Interop.Publisher
     End Enum
 
     Public Class Application
+        ''' <summary>
+        ''' The instances started and not yet quit, as a host program's processes would be.
+        ''' </summary>
+        Friend Shared Running As Integer
+
+        Public Sub New()
+            Running += 1
+        End Sub
 
         Public Function Open(ByVal Filename As String, ByVal [ReadOnly] As Boolean, ByVal AddToRecentFiles As Boolean, ByVal SaveChanges As PbSaveOptions) As Document
             Dim aDocument As New Document
@@ -65,10 +73,8 @@ Namespace Microsoft.Office.Interop.Publisher
             Return aDocument
         End Function
 
-        ''' <summary>
-        ''' Nothing runs behind the stand-in, so there is nothing to close.
-        ''' </summary>
         Public Sub Quit()
+            Running -= 1
         End Sub
 
     End Class
@@ -123,6 +129,10 @@ Namespace Microsoft.Office.Interop.Publisher
 
         Friend Sub Add(ByVal pItem As T)
             aList.Add(pItem)
+        End Sub
+
+        Friend Sub Remove(ByVal pItem As T)
+            aList.Remove(pItem)
         End Sub
 
         Public Function GetEnumerator() As IEnumerator
@@ -214,6 +224,10 @@ Namespace Microsoft.Office.Interop.Publisher
 
         Public Sub Copy()
             Clipboard = Me
+        End Sub
+
+        Public Sub Delete()
+            Parent.Shapes.Remove(Me)
         End Sub
 
         Friend Function CopyTo(ByVal pPage As Page) As Shape

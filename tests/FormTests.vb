@@ -85,6 +85,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub ProcessResamplesEveryPictureAndSavesThePublication()
+        Dim aRunning As Integer = Publisher.Application.Running
         Dim aFolder As String = NewFolder()
         Dim aTarget As String = Directory.CreateDirectory(Path.Combine(aFolder, "out")).FullName
         Using aPicture As New Drawing.Bitmap(10, 10)
@@ -99,6 +100,7 @@ Public Class FormTests
             aForm.cmdOK.PerformClick()
             Assert.Equal("Resampling complete!", aForm.lblOverall.Text)
         End Using
+        Assert.Equal(aRunning, Publisher.Application.Running)  ' Every Publisher started for the pass is quit.
         ' A picture W points wide is rendered at 300dpi into W * 300 / 72 pixels.
         Dim aSizes = {New Drawing.Size(600, 300), New Drawing.Size(300, 600), New Drawing.Size(150, 150)}
         For i = 1 To 3
@@ -107,12 +109,14 @@ Public Class FormTests
             End Using
         Next
         Dim aSaved = New Publisher.Application().Open(Path.Combine(aFolder, "out.pub"), False, False, Publisher.PbSaveOptions.pbDoNotSaveChanges)
-        Dim aShapes = {aSaved.Pages.Item(1).Shapes.Item(3), aSaved.Pages.Item(2).Shapes.Item(3), aSaved.Pages.Item(2).Shapes.Item(4)}
+        Assert.Equal({2, 2}, {aSaved.Pages.Item(1).Shapes.Count, aSaved.Pages.Item(2).Shapes.Count})   ' The old pictures are gone.
+        Dim aShapes = {aSaved.Pages.Item(1).Shapes.Item(2), aSaved.Pages.Item(2).Shapes.Item(1), aSaved.Pages.Item(2).Shapes.Item(2)}
         Assert.Equal({"1.png 36 72 144 72", "2.png 0 0 72 144", "3.png 100 200 36 36"}, aShapes.Select(Function(s) String.Join(" ", Path.GetFileName(s.File.Replace("\", "/")), s.Left, s.Top, s.Width, s.Height)).ToArray())
     End Sub
 
     <Fact>
     Public Sub ProcessStopsBeforeOpeningAnythingWhenAFieldOrTheFolderIsWrong()
+        Dim aRunning As Integer = Publisher.Application.Running
         Dim aFolder As String = NewFolder()
         Dim aMissing As String = Path.Combine(aFolder, "missing.pub")   ' Opening it would throw.
         Using aForm = ShownForm()
@@ -132,6 +136,7 @@ Public Class FormTests
             aForm.cmdOK.PerformClick()          ' A folder that holds files, and Cancel to the question.
             Assert.True(aForm.Enabled)
         End Using
+        Assert.Equal(aRunning, Publisher.Application.Running)
         Assert.Equal({Path.Combine(aFolder, "kept.txt")}, Directory.GetFiles(aFolder))
     End Sub
 
