@@ -198,7 +198,7 @@ Public Class frmProcessor
         Dim aFSO As Scripting.FileSystemObject
         Dim i As Integer
         Dim aFile As Scripting.File
-        Dim OldTop, OldLeft, OldHeight, OldWidth As Object
+        Dim OldTop, OldLeft, OldWidth, OldHeight As Object
         Dim OldParent As Publisher.Page
         Dim OldBright, OldContrast As Single
 
@@ -251,16 +251,14 @@ Public Class frmProcessor
 
         OldTop = aShape.Top
         OldLeft = aShape.Left
-        ' The names are swapped here and swapped again in AddPicture below, so the new picture
-        ' still gets the old width as its width and the old height as its height.
-        OldHeight = aShape.Width
-        OldWidth = aShape.Height
+        OldWidth = aShape.Width
+        OldHeight = aShape.Height
         OldParent = aShape.Parent
 
         OldParent.Shapes.AddPicture(file, _
             LinkToFile:=Microsoft.Office.Core.MsoTriState.msoFalse, _
             SaveWithDocument:=Microsoft.Office.Core.MsoTriState.msoTrue, _
-            Left:=OldLeft, Top:=OldTop, Width:=OldHeight, Height:=OldWidth)
+            Left:=OldLeft, Top:=OldTop, Width:=OldWidth, Height:=OldHeight)
         aShape.Delete()
 
         aPublisherApp.Quit()
