@@ -67,7 +67,7 @@ Public Class frmProcessor
         Dim aDO As System.Windows.Forms.IDataObject
         Dim aReturn As DialogResult
 
-        Dim i As Integer
+        Dim aDpi As Integer
         Dim aPublisherApp As Publisher.Application
 
         If txtFolder.Text = "" Then
@@ -96,7 +96,7 @@ Public Class frmProcessor
             Exit Sub
         End If
 
-        i = Me.GetVRes(aPRes)
+        aDpi = Me.GetVRes(aPRes)
 
         aFileSystemObject = New FileSystemObject
 
@@ -196,13 +196,13 @@ Public Class frmProcessor
         Dim aNewPage As Publisher.Page
         Dim aNewPictureFormat As Publisher.PictureFormat
         Dim aFSO As Scripting.FileSystemObject
-        Dim i As Integer
+        Dim aDpi As Integer
         Dim aFile As Scripting.File
         Dim OldTop, OldLeft, OldWidth, OldHeight As Object
         Dim OldParent As Publisher.Page
         Dim OldBright, OldContrast As Single
 
-        i = GetVRes(pRes)
+        aDpi = GetVRes(pRes)
 
         aFSO = New Scripting.FileSystemObject
 
@@ -232,8 +232,8 @@ Public Class frmProcessor
 
         ' Scales by target dpi over 96, so 96dpi leaves the size unchanged, while 300dpi gives 300
         ' / 96 = 3.125 and a 2-inch-wide shape becomes 6.25 inches.
-        aNewShape.Width = aNewShape.Width * (i / 96)     'Make the picture many more dots
-        aNewShape.Height = aNewShape.Height * (i / 96)   'Note that 0.5 * 2 = 1 in most cases (shape and page resized)
+        aNewShape.Width = aNewShape.Width * (aDpi / 96)     'Make the picture many more dots
+        aNewShape.Height = aNewShape.Height * (aDpi / 96)   'Note that 0.5 * 2 = 1 in most cases (shape and page resized)
 
         ' The page is sized to the scaled shape so the saved picture holds only the shape, with no
         ' page margin around it.
